@@ -8,12 +8,12 @@ Module Module1
     ''' the output is enabled, so they are in effect when it turns on.
     ''' </summary>
     Sub Main()
-        ' Close sits inside the Try, so it is reached only when every earlier step succeeds.
+        Dim myN57xx As AgilentN57xxLib.AgilentN57xx = Nothing
         Try
             ' Show how to connect to the power supply.
 
             ' Create the power supply object.
-            Dim myN57xx As New AgilentN57xxLib.AgilentN57xx
+            myN57xx = New AgilentN57xxLib.AgilentN57xx
 
             ' Initialize the power supply.
             myN57xx.Initialize("GPIB0::5::INSTR", True, True, "")
@@ -56,13 +56,13 @@ Module Module1
             ' Show the value of the voltage measurement.
             MsgBox("Voltage Measurement = " & CStr(voltageMeasurement))
 
-            ' Close the power supply.
-            myN57xx.Close()
-
         Catch ex As System.Exception
             ' Only the message is shown and nothing is rethrown, so Main returns normally after
             ' any failure.
             MsgBox(ex.Message)
+        Finally
+            ' Close the power supply.
+            If myN57xx IsNot Nothing Then myN57xx.Close()
         End Try
     End Sub
 
