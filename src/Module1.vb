@@ -54,7 +54,7 @@ Module Module1
             Dim voltageMeasurement As Double = myN57xx.Output.Measure(AgilentN57xxMeasureTypeEnum.AgilentN57xxMeasureVoltage)
 
             ' Show the value of the voltage measurement.
-            MsgBox("Voltage Measurement = " & CStr(voltageMeasurement))
+            MsgBox("Voltage Measurement = " & voltageMeasurement)
 
         Catch ex As System.Exception
             ' Only the message is shown and nothing is rethrown, so Main returns normally after
